@@ -470,7 +470,7 @@ Public Class Form_Main
                 Exit Sub
             End If
             Dim Bpath As String = System.Windows.Forms.Application.StartupPath
-            Bpath = Bpath & "\media"
+            Bpath = Path.Combine(Bpath, "media")
 
             LV1.Items.Clear()
 

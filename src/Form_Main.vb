@@ -154,6 +154,7 @@ Public Class Form_Main
 
     Private Sub BG1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BG1.RunWorkerCompleted
         Button2.Enabled = True
+        BGLogin.RunWorkerAsync()
 
     End Sub
 

@@ -3,7 +3,7 @@
 ' 127.0.0.1:<port> that tunnels CONNECT opensea.io:443 and www.opensea.io:443 (and no other host)
 ' to its own HTTPS server, whose certificate it signs with a CA that it makes at start. It serves
 ' the marketplace's pages and the wallet's windows with the elements that Form_Main looks up, keeps
-' what it is sent, and prints one line for each item created, each listing and each unlock.
+' what it is sent, and prints one line for each request, item created, listing and unlock.
 ' Usage: OpenseaStandIn <port> <wallet password> <Chromium policy file to write>
 Imports System.IO
 Imports System.Net
@@ -68,7 +68,7 @@ Module Program
         request.CertificateExtensions.Add(names.Build())
         request.CertificateExtensions.Add(New X509EnhancedKeyUsageExtension(New OidCollection From {New Oid("1.3.6.1.5.5.7.3.1")}, False))
         Dim serial = BitConverter.GetBytes(DateTime.Now.Ticks)
-        Using signed = request.Create(issuer, DateTimeOffset.Now.AddDays(-1), DateTimeOffset.Now.AddDays(30), serial)
+        Using signed = request.Create(issuer, issuer.NotBefore, issuer.NotAfter, serial)
             Return X509CertificateLoader.LoadPkcs12(signed.CopyWithPrivateKey(key).Export(X509ContentType.Pfx), Nothing)
         End Using
     End Function
@@ -129,6 +129,7 @@ Module Program
     Async Function Serve(context As HttpContext) As Task
         Dim request = context.Request
         Dim path = request.Path.Value
+        Console.WriteLine($"{request.Method} https://{request.Host}{path}")
         Dim form = If(request.HasFormContentType, Await request.ReadFormAsync(), Nothing)
         Dim parts = path.Split("/"c)
         Dim body As String = Nothing

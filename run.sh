@@ -17,18 +17,18 @@ dotnet build stubs/OpenseaStandIn -v q -nologo
 dotnet build tests -v q -nologo
 chown -R "$user" src/bin tests/bin
 
-pids=()
-trap 'kill -KILL "${pids[@]}" 2>/dev/null || true' EXIT
 mkdir -p /etc/chromium/policies/managed
 policy=/etc/chromium/policies/managed/opensea-stand-in.json
 rm -f "$policy"
 dotnet stubs/OpenseaStandIn/bin/Debug/net10.0/OpenseaStandIn.dll "$port" YOUR_WALLET_PASSWORD "$policy" >"$log" 2>&1 &
-pids+=($!)
+stand_in=$!
+xvfb=
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-  pids+=($!)
+  xvfb=$!
   export DISPLAY=:99
 fi
+trap 'kill -KILL $stand_in; kill $xvfb 2>/dev/null' EXIT
 for _ in $(seq 100); do [ -s "$policy" ] && [ -e "/tmp/.X11-unix/X${DISPLAY#*:}" ] && break; sleep 0.2; done
 
 as_user=(runuser -u "$user" -- env DISPLAY="$DISPLAY" MONO_IOMAP=all STANDIN_LOG="$log")

@@ -89,6 +89,7 @@ Public Class FormTests
         Assert.Equal({"1.", "2.", "3."}, rows.Select(Function(r) r.Text))
         Assert.Equal({"B", "a", "c"}, rows.Select(Function(r) r.SubItems(1).Text).OrderBy(Function(n) n, StringComparer.Ordinal))
         For Each row In rows
+            Assert.StartsWith(media & Path.DirectorySeparatorChar, row.SubItems(2).Text)
             Assert.True(File.Exists(row.SubItems(2).Text), row.SubItems(2).Text)
             Assert.Equal(row.SubItems(1).Text, Path.GetFileNameWithoutExtension(row.SubItems(2).Text))
             Assert.Equal(If(row.Index Mod 2 = 0, Color.AntiqueWhite, form.LV1.BackColor), row.BackColor)

@@ -16,6 +16,8 @@ id "$user" >/dev/null 2>&1 || useradd -m "$user"
 dotnet build stubs/OpenseaStandIn -v q -nologo
 dotnet build tests -v q -nologo
 chown -R "$user" src/bin tests/bin
+# The user must reach the build folders through the folders above them.
+d=$PWD; until runuser -u "$user" -- test -x "$PWD" || [ "$d" = / ]; do chmod o+x "$d"; d=$(dirname "$d"); done
 
 mkdir -p /etc/chromium/policies/managed
 policy=/etc/chromium/policies/managed/opensea-stand-in.json
@@ -24,12 +26,13 @@ dotnet stubs/OpenseaStandIn/bin/Debug/net10.0/OpenseaStandIn.dll "$port" YOUR_WA
 stand_in=$!
 xvfb=
 if [ -z "${DISPLAY:-}" ]; then
-  Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  rm -f /tmp/opensea-display
+  Xvfb -displayfd 3 -screen 0 1280x1024x24 3>/tmp/opensea-display 2>/dev/null &
   xvfb=$!
-  export DISPLAY=:99
 fi
 trap 'kill -KILL $stand_in; kill $xvfb 2>/dev/null' EXIT
-for _ in $(seq 100); do [ -s "$policy" ] && [ -e "/tmp/.X11-unix/X${DISPLAY#*:}" ] && break; sleep 0.2; done
+for _ in $(seq 100); do [ -s "$policy" ] && { [ -z "$xvfb" ] || [ -s /tmp/opensea-display ]; } && break; sleep 0.2; done
+[ -z "$xvfb" ] || export DISPLAY=":$(cat /tmp/opensea-display)"
 
 as_user=(runuser -u "$user" -- env DISPLAY="$DISPLAY" MONO_IOMAP=all STANDIN_LOG="$log")
 if [ "${1:-}" = test ]; then

@@ -75,6 +75,20 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub SettingsAreReadAndWrittenOnlyInTheirSection()
+        File.WriteAllLines(FilePath, {"[other]", "name=Other", "price=9", "", "[setting]", "name=Old", "numberstart=1", "numberend=2", "", "[more]", "price=8"})
+        Dim form As New Form_Main()
+        form.Show()
+        Assert.Equal({"Old", ""}, {form.TxtName.Text, form.TxtHarga.Text})
+        form.TxtName.Text = "New"
+        form.Button4.PerformClick()
+        form.Hide()
+        Assert.Equal({"[other]", "name=Other", "price=9", "", "[setting]", "name=New", "numberstart=1", "numberend=2", "linkcolletion=",
+                      "description=", "price=", "autonumber=False", "polygon=False", "folder=", "", "[more]", "price=8"},
+                     File.ReadAllLines(FilePath))
+    End Sub
+
+    <Fact>
     Public Sub LoadAssetListsTheMediaFilesBesideTheProgram()
         Dim media = Path.Combine(Here, "media")
         If Directory.Exists(media) Then Directory.Delete(media, True)

@@ -30,21 +30,22 @@ Public Class FormTests
         End While
     End Sub
 
+    Shared Function Fields(form As Form_Main) As String()
+        Return {form.TxtLink.Text, form.TxtName.Text, form.TxtDesc.Text, form.TxtNS.Text, form.TxtNE.Text, form.TxtHarga.Text,
+                form.TxtImportLokasi.Text, form.CBNumber.Checked.ToString(), form.CheckBox1.Checked.ToString()}
+    End Function
+
     <Fact>
     Public Sub StartFillsEveryFieldFromTheSettingsFile()
         Dim form = OpenForm("linkcolletion=https://opensea.io/collection/start", "name=Start", "description=About",
                             "numberstart=3", "numberend=9", "price=0.5", "folder=media", "autonumber=True", "polygon=True")
-        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "3", "9", "0.5", "media"},
-                     {form.TxtLink.Text, form.TxtName.Text, form.TxtDesc.Text, form.TxtNS.Text, form.TxtNE.Text, form.TxtHarga.Text, form.TxtImportLokasi.Text})
-        Assert.True(form.CBNumber.Checked And form.CheckBox1.Checked)
+        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "3", "9", "0.5", "media", "True", "True"}, Fields(form))
         form.Hide()
 
         ' An empty numberstart stops the reading: what comes after it keeps the form's own values.
         form = OpenForm("linkcolletion=https://opensea.io/collection/start", "name=Start", "description=About",
                         "numberstart=", "numberend=9", "price=0.5", "folder=media", "autonumber=True", "polygon=True")
-        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "", "", "0.001", ""},
-                     {form.TxtLink.Text, form.TxtName.Text, form.TxtDesc.Text, form.TxtNS.Text, form.TxtNE.Text, form.TxtHarga.Text, form.TxtImportLokasi.Text})
-        Assert.False(form.CBNumber.Checked Or form.CheckBox1.Checked)
+        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "", "", "0.001", "", "False", "False"}, Fields(form))
         form.Hide()
     End Sub
 
@@ -68,9 +69,7 @@ Public Class FormTests
 
         form = New Form_Main()
         form.Show()
-        Assert.Equal({"https://opensea.io/collection/saved", "Saved", "Typed", "4", "8", "0.2", "media"},
-                     {form.TxtLink.Text, form.TxtName.Text, form.TxtDesc.Text, form.TxtNS.Text, form.TxtNE.Text, form.TxtHarga.Text, form.TxtImportLokasi.Text})
-        Assert.True(form.CBNumber.Checked And form.CheckBox1.Checked)
+        Assert.Equal({"https://opensea.io/collection/saved", "Saved", "Typed", "4", "8", "0.2", "media", "True", "True"}, Fields(form))
         form.Hide()
     End Sub
 

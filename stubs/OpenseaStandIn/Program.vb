@@ -31,8 +31,6 @@ Module Program
         WalletPassword = args(1)
         Dim ca = MakeCertificate("CN=OpenSea stand-in CA", Nothing)
         Dim site = MakeCertificate("CN=opensea.io", ca)
-        File.WriteAllText(args(2), "{""ProxySettings"": {""ProxyMode"": ""fixed_servers"", ""ProxyServer"": ""127.0.0.1:" & port &
-                          """}, ""CACertificates"": [""" & Convert.ToBase64String(ca.RawData) & """]}")
 
         Dim builder = WebApplication.CreateBuilder()
         builder.Configuration("Logging:LogLevel:Default") = "None"
@@ -43,6 +41,9 @@ Module Program
 
         Dim proxy As New TcpListener(IPAddress.Loopback, port)
         proxy.Start()
+        ' Written once the stand-in listens: Chromium goes through it and trusts its CA.
+        File.WriteAllText(args(2), "{""ProxySettings"": {""ProxyMode"": ""fixed_servers"", ""ProxyServer"": ""127.0.0.1:" & port &
+                          """}, ""CACertificates"": [""" & Convert.ToBase64String(ca.RawData) & """]}")
         Console.WriteLine("stand-in: proxy on 127.0.0.1:" & port)
         While True
             Dim client = proxy.AcceptTcpClient()

@@ -120,10 +120,14 @@ Module Program
         End SyncLock
     End Function
 
+    Function Listing(item As Item) As String
+        Return If(item.Price Is Nothing, "not listed", "listed at " & H(item.Price))
+    End Function
+
     Function ItemPage(item As Item, created As Boolean) As String
         Return $"<div id=""main""><div><div><div><div><span>{H(item.Name)}</span><span><a href=""/assets/{item.Id}/sell"">Sell</a></span></div></div>" &
                $"<p>{H(item.Description)}</p><p>Chain: {H(item.Chain)}. File: {H(item.FileName)}, {item.FileSize} bytes. " &
-               $"{If(item.Price Is Nothing, "Not listed", "Listed at " & H(item.Price))}</p></div></div></div>" &
+               Listing(item) & "</p></div></div></div>" &
                "<div></div><div></div><div></div>" & Dialog("created", "You created " & H(item.Name), created)
     End Function
 
@@ -148,8 +152,7 @@ Module Program
             Dim list As New Text.StringBuilder()
             SyncLock Items
                 For Each item In Items.Where(Function(i) i.Collection = parts(2))
-                    list.Append($"<li><a href=""/assets/{item.Id}"">{H(item.Name)}</a>: {H(item.Chain)}, " &
-                                $"{If(item.Price Is Nothing, "not listed", "listed at " & H(item.Price))}</li>")
+                    list.Append($"<li><a href=""/assets/{item.Id}"">{H(item.Name)}</a>: {H(item.Chain)}, {Listing(item)}</li>")
                 Next
             End SyncLock
             body = $"<div id=""main""><div><div><div><span><a href=""/asset/create?collection={H(parts(2))}"">Add item</a></span></div>" &

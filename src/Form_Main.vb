@@ -44,10 +44,9 @@ Public Class Form_Main
             txtlink.Text = readini(FilePath, "setting", "linkcolletion", "")
             txtname.Text = readini(FilePath, "setting", "name", "")
             txtdesc.Text = readini(FilePath, "setting", "description", "")
-            ' The ini value is converted to Integer here. An empty or non-numeric value throws,
-            ' and the Catch then skips every setting below this line.
-            snumber = readini(FilePath, "setting", "numberstart", "")
-            enumber = readini(FilePath, "setting", "numberend", "")
+            ' An empty or non-numeric value reads as 0.
+            snumber = Val(readini(FilePath, "setting", "numberstart", ""))
+            enumber = Val(readini(FilePath, "setting", "numberend", ""))
             txtns.Text = snumber
             txtne.Text = enumber
             txtharga.Text = readini(FilePath, "setting", "price", "")
@@ -87,7 +86,6 @@ Public Class Form_Main
             chromeOptions1.AddArgument("--disable-notifications")
             chromeOptions1.AddArgument("--disable-popup-blocking")
             chromeOptions1.AddArgument("--enable-automation")
-            chromeOptions1.AddArgument("--disable-web-security")
             ' Only one driver is ever created. Later calls reuse it and skip the home page
             ' navigation.
             If driver1 Is Nothing Then
@@ -208,7 +206,7 @@ Public Class Form_Main
                             Xpartklik("//*[@id='main']/div/div/div[1]/div/span[2]/a")
                             InputName("price", txtHarga.Text)
                             XCSSklik("button[type='submit']")
-                            XCSSklik("button[class='Blockreact__Block-sc-1xf18x6-0 Buttonreact__StyledButton-sc-glfma3-0 bhqEJb fzwDgL'")
+                            XCSSklik("button[class='Blockreact__Block-sc-1xf18x6-0 Buttonreact__StyledButton-sc-glfma3-0 bhqEJb fzwDgL']")
                             Thread.Sleep(TimeSpan.FromSeconds(5))
                             ' The signature prompt opens as the newest window. Focus must return
                             ' to the first window before the remaining clicks.
@@ -380,7 +378,7 @@ Public Class Form_Main
     Public Function GetRandom(ByVal Min As Integer, ByVal Max As Integer) As Integer
         Dim Generator As System.Random = New System.Random()
 
-        GetRandom = Math.Ceiling(Rnd() * 2)
+        GetRandom = Generator.Next(Min, Max + 1)
 
     End Function
 
@@ -399,13 +397,14 @@ Public Class Form_Main
             If BtnMulai.Text = "Auto Upload&&Sell" Then
                 mulai = True
                 BtnMulai.Text = "STOP"
-                ' Reloads the file list so the rows match the media folder before the worker reads
+                ' Reloads the file list so the rows match the chosen folder before the worker reads
                 ' them.
                 Button3.PerformClick()
                 BGProses.RunWorkerAsync()
                 BtnSell.Enabled = False
             ElseIf BtnMulai.Text = "STOP" Then
                 mulai = False
+                BtnMulai.Enabled = False
                 BtnMulai.Text = "Auto Upload&&Sell"
 
             End If
@@ -464,14 +463,13 @@ Public Class Form_Main
             Dim icount As Long = 1
             Dim eExt As String
 
-            ' Only the emptiness of the folder box is checked. Files are always read from the
-            ' media folder under the startup path.
+            ' A relative folder is taken under the startup path.
             If txtImportLokasi.Text = "" Then
                 txtImportLokasi.Focus()
                 Exit Sub
             End If
             Dim Bpath As String = System.Windows.Forms.Application.StartupPath
-            Bpath = Path.Combine(Bpath, "media")
+            Bpath = Path.Combine(Bpath, txtImportLokasi.Text)
 
             LV1.Items.Clear()
 

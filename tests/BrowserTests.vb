@@ -43,6 +43,9 @@ Public Class BrowserTests
         Dim seen = File.ReadAllLines(Events).Skip(before).ToList()
         Assert.InRange(seen.IndexOf("GET https://www.opensea.io/"), 0, seen.IndexOf("GET https://opensea.io/collection/opened") - 1)
         Assert.True(form.Button2.Enabled)
+        ' A page of one origin cannot read a page of another.
+        Assert.Equal("refused", driver1.ExecuteAsyncScript(
+            "fetch('https://www.opensea.io/').then(r => r.text()).then(() => arguments[0]('read'), () => arguments[0]('refused'))"))
     End Sub
 
     <Fact>

@@ -42,10 +42,10 @@ Public Class FormTests
         Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "3", "9", "0.5", "media", "True", "True"}, Fields(form))
         form.Hide()
 
-        ' An empty numberstart stops the reading: what comes after it keeps the form's own values.
+        ' An empty numberstart reads as 0, and the settings after it are still read.
         form = OpenForm("linkcolletion=https://opensea.io/collection/start", "name=Start", "description=About",
                         "numberstart=", "numberend=9", "price=0.5", "folder=media", "autonumber=True", "polygon=True")
-        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "", "", "0.001", "", "False", "False"}, Fields(form))
+        Assert.Equal({"https://opensea.io/collection/start", "Start", "About", "0", "9", "0.5", "media", "True", "True"}, Fields(form))
         form.Hide()
     End Sub
 
@@ -107,6 +107,14 @@ Public Class FormTests
             Assert.Equal(row.SubItems(1).Text, Path.GetFileNameWithoutExtension(row.SubItems(2).Text))
             Assert.Equal(If(row.Index Mod 2 = 0, Color.AntiqueWhite, form.LV1.BackColor), row.BackColor)
         Next
+
+        ' The folder box names the folder that is listed.
+        Dim chosen = Path.Combine(Here, "chosen")
+        Directory.CreateDirectory(chosen)
+        File.WriteAllText(Path.Combine(chosen, "d.gif"), "d")
+        form.TxtImportLokasi.Text = "chosen"
+        form.Button3.PerformClick()
+        Assert.Equal({Path.Combine(chosen, "d.gif")}, form.LV1.Items.Cast(Of ListViewItem)().Select(Function(r) r.SubItems(2).Text))
 
         ' With an empty folder box nothing is listed.
         form.TxtImportLokasi.Text = ""

@@ -109,7 +109,7 @@ Public Class Form_Main
         End Try
     End Sub
 
-    Private Sub Form_Utama_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub Form_Main_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' Driver processes are ended first. Any error from Quit or Close is swallowed,
             ' including when driver1 was never created.

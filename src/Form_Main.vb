@@ -64,9 +64,6 @@ Public Class Form_Main
     Sub BukaBrowser()
         Try
             proxyweb = "203.0.113.10:443"
-            Dim splitproxy() As String = proxyweb.Split(":")
-            Dim proxyserver As String
-            proxyserver = splitproxy(0)
             myProxy = New OpenQA.Selenium.Proxy
             myProxy.Kind = ProxyKind.Manual
             myProxy.IsAutoDetect = False
@@ -161,7 +158,6 @@ Public Class Form_Main
     ''' takes effect before the next row, never during one.
     ''' </summary>
     Private Sub BGProses_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles BGProses.DoWork
-        Dim nomerProses = 1
         driver1.Navigate.GoToUrl(txtlink.Text)
         For n = 0 To lv1.Items.Count - 1
             Try
@@ -175,9 +171,8 @@ Public Class Form_Main
                         ' The counter is advanced before the first upload. For example, a start
                         ' number of 5 names the first item "Sample Gallery#6" and leaves 6 in the
                         ' box.
-                        Dim intSnumber As Integer = Snumber + 1
-                        Snumber = intSnumber
-                        txtns.Text = intSnumber
+                        Snumber += 1
+                        txtns.Text = Snumber
                         NewName = txtname.Text & "#" & txtns.Text
                     Else
                         ' Without auto numbering, the name comes from the file name without its
@@ -217,7 +212,6 @@ Public Class Form_Main
                             Thread.Sleep(TimeSpan.FromSeconds(5))
                             'RENAME FILE
                             lv1.Items(n).SubItems(1).Text = NewName
-                            Dim origfilename As String = FileLocation
                             Dim playerNewFileName As String
                             Dim nameFile As String = Path.GetExtension(FileLocation)
                             ' For example: StartupPath\Sample Gallery\Sample Gallery#6.png,
@@ -226,10 +220,10 @@ Public Class Form_Main
 
                             Dim TargetDirectory As New DirectoryInfo(System.Windows.Forms.Application.StartupPath & "\" & txtname.Text)
                             If TargetDirectory.Exists Then
-                                Rename(origfilename, playerNewFileName)
+                                Rename(FileLocation, playerNewFileName)
                             Else
                                 TargetDirectory.Create()
-                                Rename(origfilename, playerNewFileName)
+                                Rename(FileLocation, playerNewFileName)
                                 File.Delete(FileLocation)
                             End If
                             Exit While
@@ -299,8 +293,7 @@ Public Class Form_Main
         Dim repet = True
         While repet = True
             Try
-                Dim elemen = driver1.FindElement(By.Id(ID))
-                elemen.SendKeys(val)
+                driver1.FindElement(By.Id(ID)).SendKeys(val)
                 repet = False
                 InputID = True
             Catch ex As Exception
@@ -314,8 +307,7 @@ Public Class Form_Main
         Dim repet = True
         While repet = True
             Try
-                Dim elemen = driver1.FindElement(By.Name(name))
-                elemen.SendKeys(val)
+                driver1.FindElement(By.Name(name)).SendKeys(val)
                 repet = False
                 InputName = True
             Catch ex As Exception
@@ -330,14 +322,12 @@ Public Class Form_Main
     ''' Unlike the click helpers, it gives up and returns False.
     ''' </summary>
     Function WaitXpart(xpart As String) As Boolean
-        Dim repeat = True
         Dim sw As New Stopwatch()
         sw.Start()
         While (sw.ElapsedMilliseconds < waitdelay)
             Try
-                Dim elemen = driver1.FindElement(By.XPath(xpart))
+                driver1.FindElement(By.XPath(xpart))
                 sw.Stop()
-                repeat = False
                 Return True
             Catch ex As Exception
             End Try
@@ -346,28 +336,24 @@ Public Class Form_Main
     End Function
 
     Function WaitID(ID As String) As Boolean
-        Dim repeat = True
         Dim sw As New Stopwatch()
         sw.Start()
         While (sw.ElapsedMilliseconds < waitdelay)
             Try
-                Dim elemen = driver1.FindElement(By.Id(ID))
+                driver1.FindElement(By.Id(ID))
                 sw.Stop()
-                repeat = False
                 Return True
             Catch ex As Exception
             End Try
         End While
     End Function
     Function WaitName(name As String) As Boolean
-        Dim repeat = True
         Dim sw As New Stopwatch()
         sw.Start()
         While (sw.ElapsedMilliseconds < waitdelay)
             Try
-                Dim elemen = driver1.FindElement(By.Name(name))
+                driver1.FindElement(By.Name(name))
                 sw.Stop()
-                repeat = False
                 Return True
             Catch ex As Exception
             End Try
@@ -475,27 +461,21 @@ Public Class Form_Main
 
             ' Includes every subfolder, numbered in the order returned.
             For Each sFile In System.IO.Directory.GetFiles(Bpath, "*", System.IO.SearchOption.AllDirectories)
-                Dim FileName As String = ""
-                Dim ShortFileName As String = ""
-                Dim fInfo
-                Dim Size, extention As String
-                FileName = sFile
-                eExt = System.IO.Path.GetExtension(FileName)
+                Dim extention As String
+                eExt = System.IO.Path.GetExtension(sFile)
                 ' Upper-casing makes the extension test case-insensitive.
                 extention = UCase(eExt)
 
                 If extention = ".MP3" Or extention = ".MP4" Or extention = ".MPG" Or extention = ".MKV" Or extention = ".FLV" Or extention = ".3GP" Or extention = ".AVI" Or extention = ".JPG" Or extention = ".JPEG" Or extention = ".PNG" Or extention = ".GIF" Or extention = ".MID" Or extention = ".MID" Then
 
                     Try
-                        ShortFileName = Path.GetFileName(sFile)
                         Dim NoExten As String = Path.GetFileNameWithoutExtension(sFile)
-                        fInfo = My.Computer.FileSystem.GetFileInfo(FileName)
                         ' BBThumbs files are skipped without taking a row number.
                         If NoExten = "BBThumbs" Then Continue For
                         Dim item As ListViewItem = LV1.Items.Add(icount & ".")
                         With item
                             .SubItems.Add(NoExten)
-                            .SubItems.Add(FileName)
+                            .SubItems.Add(sFile)
                             ' Shades odd-numbered rows.
                             If icount Mod 2 <> 0 Then
                                 .BackColor = Color.AntiqueWhite

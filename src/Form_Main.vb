@@ -212,18 +212,18 @@ Public Class Form_Main
                             Thread.Sleep(TimeSpan.FromSeconds(5))
                             'RENAME FILE
                             lv1.Items(n).SubItems(1).Text = NewName
-                            Dim playerNewFileName As String
-                            Dim nameFile As String = Path.GetExtension(FileLocation)
+                            Dim newFilePath As String
+                            Dim extension As String = Path.GetExtension(FileLocation)
                             ' For example: StartupPath\Sample Gallery\Sample Gallery#6.png,
                             ' keeping the original extension.
-                            playerNewFileName = System.Windows.Forms.Application.StartupPath & "\" & txtname.Text & "\" & NewName & nameFile
+                            newFilePath = System.Windows.Forms.Application.StartupPath & "\" & txtname.Text & "\" & NewName & extension
 
                             Dim TargetDirectory As New DirectoryInfo(System.Windows.Forms.Application.StartupPath & "\" & txtname.Text)
                             If TargetDirectory.Exists Then
-                                Rename(FileLocation, playerNewFileName)
+                                Rename(FileLocation, newFilePath)
                             Else
                                 TargetDirectory.Create()
-                                Rename(FileLocation, playerNewFileName)
+                                Rename(FileLocation, newFilePath)
                                 File.Delete(FileLocation)
                             End If
                             Exit While
@@ -275,11 +275,11 @@ Public Class Form_Main
         End While
     End Function
 
-    Function XCSSklik(xpart As String) As Boolean
+    Function XCSSklik(selector As String) As Boolean
         Dim repet = True
         While repet = True
             Try
-                driver1.FindElement(By.CssSelector(xpart)).Click()
+                driver1.FindElement(By.CssSelector(selector)).Click()
                 repet = False
                 XCSSklik = True
             Catch ex As Exception
